@@ -94,8 +94,9 @@ Module Tests
 
     Sub UpdateProduct()
         Dim situation As XmlNode = Service().GetProductSituation(2)
-        Dim wanted As String = (CInt(situation.SelectSingleNode("//Products/@UnitsOnOrder").Value) + 5).ToString()
-        situation.SelectSingleNode("//Products/@UnitsOnOrder").Value = wanted
+        Dim unitsOnOrder As XmlNode = situation.SelectSingleNode("//Products/@UnitsOnOrder")
+        Dim wanted As String = (CInt(unitsOnOrder.Value) + 5).ToString()
+        unitsOnOrder.Value = wanted
         Assert(Service().UpdateProduct(situation), "UpdateProduct gave False")
         Assert(Service().GetProductSituation(2).SelectSingleNode("//Products/@UnitsOnOrder").Value = wanted, "UnitsOnOrder not " + wanted)
     End Sub

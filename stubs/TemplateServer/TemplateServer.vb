@@ -11,14 +11,16 @@ Module TemplateServer
         Dim config As New XmlDocument
         config.Load("Web.config")
         Dim setting As Func(Of String, String) = Function(key) config.SelectSingleNode("//appSettings/add[@key='" + key + "']/@value").Value
+        Dim connectionString As String = setting("SQLConnectionString")
+        Dim templateDirectory As String = setting("TemplateDirectory")
         Dim listener As New HttpListener
         listener.Prefixes.Add(setting("IISConnectionURL") + "/Template/")
         listener.Start()
         While True
             Dim context As HttpListenerContext = listener.GetContext()
-            Dim command As New SqlXmlCommand(setting("SQLConnectionString"))
+            Dim command As New SqlXmlCommand(connectionString)
             command.CommandType = SqlXmlCommandType.TemplateFile
-            command.CommandText = Path.Combine(setting("TemplateDirectory"), Path.GetFileName(context.Request.Url.AbsolutePath))
+            command.CommandText = Path.Combine(templateDirectory, Path.GetFileName(context.Request.Url.AbsolutePath))
             command.Params.Add(context.Request.QueryString)
             Try
                 Dim result As Stream = command.ExecuteStream()
