@@ -12,6 +12,7 @@ INSERT IGNORE INTO Products VALUES
   (1, 'Chai', 18.00, 39, 0),
   (2, 'Chang', 19.00, 17, 40),
   (3, 'Aniseed Syrup', 10.00, 13, 70),
-  (4, 'Chef Anton''s Cajun Seasoning', 22.00, 53, 0);
+  (4, 'Chef Anton''s Cajun Seasoning', 22.00, 53, 0),
+  (5, 'Pâté chinois', 24.00, 115, 0);
 CREATE USER IF NOT EXISTS 'northweb'@'localhost' IDENTIFIED BY 'northweb';
 GRANT SELECT, UPDATE ON Northwind.* TO 'northweb'@'localhost';

@@ -80,7 +80,7 @@ Module Tests
         Next
         form(button) = "x"
         Dim page As String = Text.Encoding.UTF8.GetString(client.UploadValues(Site + "Products.aspx", form))
-        Assert(page.Contains(label) AndAlso page.Contains("<table") AndAlso page.Contains("<td>Chai</td>") AndAlso page.Contains("<td>Aniseed Syrup</td>"), page)
+        Assert(page.Contains(label) AndAlso page.Contains("<table") AndAlso page.Contains("<td>Chai</td>") AndAlso page.Contains("<td>Aniseed Syrup</td>") AndAlso page.Contains("<td>Pâté chinois</td>"), page)
     End Sub
 
     Function Service() As WSProduct

@@ -63,7 +63,7 @@ Public Class CProduct
         HttpResp = Request.GetResponse()
 
         ResponseStream = HttpResp.GetResponseStream()
-        ResponseReader = New StreamReader(ResponseStream, System.Text.Encoding.ASCII)
+        ResponseReader = New StreamReader(ResponseStream, System.Text.Encoding.UTF8)
 
         Result = ResponseReader.ReadToEnd()
         ResponseStream.Close()

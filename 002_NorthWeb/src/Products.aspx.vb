@@ -29,6 +29,10 @@ Public Class Products
         Dim oProduct As CProduct = New CProduct
         Dim Result As XmlDocument = oProduct.GetProducts()
 
+        If Result Is Nothing Then
+            lblResults.Text = "Errore nell'interrogazione locale"
+            Exit Sub
+        End If
         XmlControl.DocumentContent = Result.OuterXml
         XmlControl.TransformSource = "Xslt/Products.xslt"
         lblResults.Text = "Risultati Interrogazione Locale (SQLXML.net)"
