@@ -40,7 +40,7 @@ Public Class CProduct
 
         ' Call server-side template from our method
         sqlXCmd = New SqlXmlCommand(GlobalFunctions.SQLConnectionString)
-        sqlXCmd.CommandType = CType(5, SqlXmlCommandType)
+        sqlXCmd.CommandType = SqlXmlCommandType.TemplateFile
         sqlXCmd.CommandText = Path.Combine(GlobalFunctions.TemplateDirectory, TemplateName + ".xml")
         Dim Sqlstrm As Stream = sqlXCmd.ExecuteStream()
         Dim sReader As StreamReader = New StreamReader(Sqlstrm)
