@@ -56,7 +56,7 @@ Public Class CProduct
         Dim Result As String
 
         ' Call remote template from our method
-        Dim TemplateUrl As Object = GlobalFunctions.IISConnectionURL + "/Template/" + TemplateName
+        Dim TemplateUrl As String = GlobalFunctions.IISConnectionURL + "/Template/" + TemplateName
         Request = WebRequest.Create(TemplateUrl)
         Request.Credentials = CredentialCache.DefaultCredentials
 
